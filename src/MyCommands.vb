@@ -178,9 +178,8 @@ Public Class MyCommands
     <CommandMethod("demoPickfirst", CommandFlags.UsePickSet)> _
     Public Sub DemoPickfirstSelection()
         ' Get the current editor
-        Dim ed = Autodesk.AutoCAD.ApplicationServices. _
-          Core.Application.DocumentManager.MdiActiveDocument. _
-          Editor
+        Dim ed = _
+          Application.DocumentManager.MdiActiveDocument.Editor
 
         Dim pickFirstResult As PromptSelectionResult
         ' SelectImplied only reads the pre-selection and never prompts; it depends on the
