@@ -295,8 +295,7 @@ Public Class MyCommands
                 ' SelectLast picks the last entity added to the drawing.
                 psr = ed.SelectLast
                 If psr.Status = PromptStatus.OK Then
-                    Dim ss As SelectionSet = Nothing
-                    ss = psr.Value
+                    Dim ss As SelectionSet = psr.Value
                     ed.WriteMessage("Number of entites in Last  : " _
                          + ss.Count.ToString)
 
@@ -314,8 +313,7 @@ Public Class MyCommands
                 ' when there was none.
                 psr = ed.SelectPrevious
                 If psr.Status = PromptStatus.OK Then
-                    Dim ss As SelectionSet = Nothing
-                    ss = psr.Value
+                    Dim ss As SelectionSet = psr.Value
                     ed.WriteMessage("Number of entites in Previous : " _
                          + ss.Count.ToString)
 
