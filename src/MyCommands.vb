@@ -55,7 +55,7 @@ Public Class MyCommands
     <LispFunction("MyLispFunction", _
     "MyLispFunctionLocal")> _
     Public Function MyLispFunction(ByVal args As ResultBuffer) As Object
-        Return (1)
+        Return 1
     End Function
 
     ' the following commands are for demostation of 
