@@ -228,7 +228,7 @@ Public Class MyCommands
 
             ' let user add the enities to the PICKFIRST selection set
             Dim pko As New PromptKeywordOptions("")
-            pko.Message = "" + vbLf + "Add entities to pick first set?"
+            pko.Message = vbLf + "Add entities to pick first set?"
             pko.Keywords.Add("Yes")
             pko.Keywords.Add("No")
 
@@ -272,7 +272,7 @@ Public Class MyCommands
           Application.DocumentManager.MdiActiveDocument.Editor
 
         Dim pko As New PromptKeywordOptions("")
-        pko.Message = "" + vbLf + "Get Last or Previous?"
+        pko.Message = vbLf + "Get Last or Previous?"
         pko.Keywords.Add("Last")
         pko.Keywords.Add("Previous")
 
